@@ -36,10 +36,10 @@ Public Class Form1
         ' LinearGradientBrush throws on a rectangle with zero width or height, for example while
         ' the panel is collapsed.
         If (Panel2Rectangle.Width > 0 And Panel2Rectangle.Height > 0) Then
-            ' The first colour starts at the top edge, so GripDark is at the top and fades to
-            ' ImageMarginGradientEnd at the bottom.
-            Using Linear_Brush = New LinearGradientBrush(Panel2Rectangle, bottomColor, _
-                topColor, LinearGradientMode.Vertical)
+            ' The first colour starts at the top edge, so ImageMarginGradientEnd is at the top and
+            ' fades to GripDark at the bottom.
+            Using Linear_Brush = New LinearGradientBrush(Panel2Rectangle, topColor, _
+                bottomColor, LinearGradientMode.Vertical)
                 e.Graphics.FillRectangle(Linear_Brush, Panel2Rectangle)
             End Using
         End If
@@ -128,7 +128,57 @@ Public Class Form1
         My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.CurrentDirectory & "\ns~patcher.log", "Closing Patch Session." & vbCrLf & vbCrLf & vbCrLf, True)
     End Sub
 
+    Function CheckAndDownloadUpdates(ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Integer
+        Dim GameFolder As String = My.Computer.FileSystem.CurrentDirectory
+        Dim Updated As Integer = 0
+        WriteText("Checking for updates...")
+        'Each line of the patch list is a file's MD5 in hex and then its name, as md5sum prints it
+        Dim PatchList As String = WebClient.DownloadString("http://www.shardsite.example/patchclient/patchlist.txt")
+        For Each Line As String In PatchList.Split(New Char() {ChrW(13), ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+            If worker.CancellationPending Then
+                e.Cancel = True
+                Return Updated
+            End If
+            Dim FileName As String = Line.Substring(32).Trim(" "c, "*"c)
+            Dim LocalHash As String = ""
+            If File.Exists(GameFolder & "\" & FileName) Then
+                Using Hasher As MD5 = MD5.Create(), Stream As FileStream = File.OpenRead(GameFolder & "\" & FileName)
+                    LocalHash = BitConverter.ToString(Hasher.ComputeHash(Stream)).Replace("-", "")
+                End Using
+            End If
+            If String.Compare(LocalHash, Line.Substring(0, 32), True) <> 0 Then
+                WriteText("Downloading " & FileName & "...")
+                'Download asynchronously so that the progress bar moves, and stop it on a cancel
+                Dim Download As Threading.Tasks.Task = WebClient.DownloadFileTaskAsync("http://www.shardsite.example/patchclient/" & FileName & ".zip", GameFolder & "\ns~temp.tmp")
+                Do Until Download.IsCompleted
+                    If worker.CancellationPending Then WebClient.CancelAsync()
+                    Threading.Thread.Sleep(100)
+                Loop
+                If worker.CancellationPending Then
+                    e.Cancel = True
+                    Return Updated
+                End If
+                If Download.IsFaulted Then Throw Download.Exception.InnerException
+                If FileName = Path.GetFileName(Application.ExecutablePath) And LocalHash <> "" Then PerformSelfUpdate()
+                Dim Unzipper As New Zip.FastZip
+                Unzipper.ExtractZip(GameFolder & "\ns~temp.tmp", GameFolder, Nothing)
+                Updated += 1
+            End If
+        Next
+        If Updated = 0 Then
+            WriteText("All files are up to date.")
+        Else
+            WriteText(Updated & " file(s) updated.")
+        End If
+        Return Updated
+    End Function
+
     Function PerformSelfUpdate()
+        'The running patcher is moved aside so that the new one can be written under its name;
+        'the new version runs from the next start.
+        My.Computer.FileSystem.MoveFile(My.Computer.FileSystem.CurrentDirectory & "\" & Path.GetFileName(Application.ExecutablePath), _
+            My.Computer.FileSystem.CurrentDirectory & "\ns~patcher.old", True)
+        WriteText("The patch client was updated. The new version runs from its next start.")
         Return (1)
     End Function
 
