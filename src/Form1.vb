@@ -140,21 +140,24 @@ Public Class Form1
                 Return Updated
             End If
             Dim FileName As String = Line.Substring(32).Trim(" "c, "*"c)
+            Dim LocalFile As String = GameFolder & "\" & FileName
             Dim LocalHash As String = ""
-            If File.Exists(GameFolder & "\" & FileName) Then
-                Using Hasher As MD5 = MD5.Create(), Stream As FileStream = File.OpenRead(GameFolder & "\" & FileName)
+            If File.Exists(LocalFile) Then
+                Using Hasher As MD5 = MD5.Create(), Stream As FileStream = File.OpenRead(LocalFile)
                     LocalHash = BitConverter.ToString(Hasher.ComputeHash(Stream)).Replace("-", "")
                 End Using
             End If
             If String.Compare(LocalHash, Line.Substring(0, 32), True) <> 0 Then
                 WriteText("Downloading " & FileName & "...")
-                'Download asynchronously so that the progress bar moves, and stop it on a cancel
-                Dim Download As Threading.Tasks.Task = WebClient.DownloadFileTaskAsync("http://www.shardsite.example/patchclient/" & FileName & ".zip", GameFolder & "\ns~temp.tmp")
+                'Download asynchronously, started on the form's thread so that the progress events
+                'move the bar there, and stop it on a cancel
+                Dim Download As Task = CType(Me.Invoke(New Func(Of Task)(Function() WebClient.DownloadFileTaskAsync( _
+                    "http://www.shardsite.example/patchclient/" & FileName & ".zip", GameFolder & "\ns~temp.tmp"))), Task)
                 Do Until Download.IsCompleted
                     If worker.CancellationPending Then WebClient.CancelAsync()
                     Threading.Thread.Sleep(100)
                 Loop
-                If worker.CancellationPending Then
+                If worker.CancellationPending Or Download.IsCanceled Then
                     e.Cancel = True
                     Return Updated
                 End If

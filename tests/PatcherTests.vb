@@ -1,5 +1,3 @@
-Imports ICSharpCode.SharpZipLib.Zip
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Each test runs Form1 in a new game folder, against the stand-in site of stubs/PatchServer.
