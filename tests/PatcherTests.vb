@@ -19,6 +19,7 @@ Public Class PatcherTests
         Patcher.Dispose()
         If Site IsNot Nothing Then Site.Close()
         Environment.CurrentDirectory = Home
+        Directory.Delete(Game, True)
     End Sub
 
     ' Points the web proxy at a free local port; with files, the stand-in site serves there each
@@ -30,7 +31,7 @@ Public Class PatcherTests
         Probe.Stop()
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & Port & "/")
         If files.Length = 0 Then Return
-        Dim Folder As String = Game & ".site"
+        Dim Folder As String = Path.Combine(Game, "site")
         Directory.CreateDirectory(Folder & "/patchclient")
         File.WriteAllText(Folder & "/index.html", "")
         Dim List As String = ""
