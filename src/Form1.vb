@@ -81,8 +81,9 @@ Public Class Form1
                 WriteText("No internet connection detected!")
                 BackgroundWorker1.CancelAsync()
             End If
-            'Start the update checker asynchronously
-            BackgroundWorker1.RunWorkerAsync()
+            'Start the update checker asynchronously. RunWorkerAsync clears a cancel requested
+            'above, so the request is handed to the worker as its argument.
+            BackgroundWorker1.RunWorkerAsync(BackgroundWorker1.CancellationPending)
         End If
     End Sub
 
@@ -131,6 +132,10 @@ Public Class Form1
     Function CheckAndDownloadUpdates(ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Integer
         Dim GameFolder As String = My.Computer.FileSystem.CurrentDirectory
         Dim Updated As Integer = 0
+        If CBool(e.Argument) Then
+            e.Cancel = True
+            Return Updated
+        End If
         WriteText("Checking for updates...")
         'Each line of the patch list is a file's MD5 in hex and then its name, as md5sum prints it
         Dim PatchList As String = WebClient.DownloadString("http://www.shardsite.example/patchclient/patchlist.txt")

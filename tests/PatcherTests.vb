@@ -92,11 +92,11 @@ Public Class PatcherTests
     End Sub
 
     <Fact>
-    Public Sub WithoutTheSiteTheErrorIsShownAndLaunchIsEnabled()
+    Public Sub WithoutTheSiteUpdatesAreSkippedAndLaunchIsEnabled()
         Serve()
         Dim Dialogs = Run()
-        Assert.Contains("No internet connection detected!", Patcher.StatusBox.Text)
-        Assert.Single(Dialogs)
+        Assert.EndsWith("No internet connection detected!" & vbCrLf & "Cancelled!", Patcher.StatusBox.Text)
+        Assert.Empty(Dialogs)
         Assert.True(Patcher.OK_Button.Enabled)
         Assert.Contains("Closing Patch Session.", GameFile("ns~patcher.log"))
     End Sub
