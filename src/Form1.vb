@@ -72,8 +72,7 @@ Public Class Form1
             WriteText("Verifying internet connection...")
 
             'Check if there is a connection. Disable updates if there is none...
-            Dim InternetCheck = IsConnectionAvailable()
-            If InternetCheck = True Then
+            If IsConnectionAvailable() Then
                 'Connection detected
                 WriteText("Internet connection detected.")
             Else
