@@ -138,7 +138,7 @@ Public Class Form1
         WriteText("Checking for updates...")
         'Each line of the patch list is a file's MD5 in hex and then its name, as md5sum prints it
         Dim PatchList As String = WebClient.DownloadString("http://www.shardsite.example/patchclient/patchlist.txt")
-        For Each Line As String In PatchList.Split(New Char() {ChrW(13), ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+        For Each Line As String In PatchList.Split(vbCrLf.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
             If worker.CancellationPending Then
                 e.Cancel = True
                 Return Updated
